@@ -1,0 +1,179 @@
+Option Explicit On
+
+Imports System
+Imports System.Single
+Imports System.Math
+Imports System.Drawing.Drawing2D
+
+Public Class UCFormHeader
+
+    Private pntPointForward, pntLastPointForward As Point
+    Private pntPointCurent(15) As Point
+    Private intColorRCurent(15), intColorGCurent(15), intColorBCurent(15) As Integer
+    Private strHead, strComment As String
+    Private blIsMovie As Boolean = False
+
+    Public Property Head() As String
+        Get
+            Return strHead
+        End Get
+        Set(ByVal value As String)
+            strHead = value
+        End Set
+    End Property
+
+    Public Property Comment() As String
+        Get
+            Return strComment
+        End Get
+        Set(ByVal value As String)
+            strComment = value
+        End Set
+    End Property
+
+    ''' <summary>
+    ''' This only sets the flag; the running timer picks it up on its next tick.
+    ''' </summary>
+    Public Sub MoveOn()
+        blIsMovie = True
+    End Sub
+
+    Public Sub MoveOff()
+        blIsMovie = False
+    End Sub
+
+    Private Sub UCFormHeader_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Load
+        blIsMovie = False
+        TimerMove.Start()
+    End Sub
+
+    Private Sub TimerMove_Tick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles TimerMove.Tick
+        Dim i, R, G, B, intStep As Integer
+        Dim cTmp As Color
+
+        intStep = 5
+        ' The control must sit directly on a Form, or this cast fails on every tick.
+        cTmp = CType(Parent, Form).BackColor
+        ' Each channel is lifted by 5 and capped at 255, so a back colour of (250, 240, 240) gives
+        ' (255, 245, 245).
+        If (cTmp.R + intStep) > 255 Then
+            R = 255
+        Else
+            R = cTmp.R + intStep
+        End If
+
+        If (cTmp.G + intStep) > 255 Then
+            G = 255
+        Else
+            G = cTmp.G + intStep
+        End If
+
+        If (cTmp.B + intStep) > 255 Then
+            B = 255
+        Else
+            B = cTmp.B + intStep
+        End If
+        cTmp = Color.FromArgb(255, R, G, B)
+        PictureBox.BackColor = cTmp
+
+        ' A fresh bitmap is drawn on every tick, so nothing from the last frame carries over.
+        Dim PictureBuf As New Bitmap(PictureBox.Width, PictureBox.Height)
+
+        Dim BufGraphic As Graphics = Graphics.FromImage(PictureBuf)
+
+        Dim Image1 As Image
+        Image1 = PictureBuf
+
+        Dim c As Object
+        Dim brText As SolidBrush
+
+        Dim intLenSize As Integer
+        intLenSize = 2 ' diametr
+        If blIsMovie = True Then
+            Dim intDx, intDy As Integer
+            ' Oldest squares are drawn first, so newer ones sit on top; index 15 only holds a
+            ' position and is never drawn.
+            For i = pntPointCurent.Length - 2 To 0 Step -1
+                If ModMain.DefaultInterfaceIsVika Then
+                    ' Alpha is 16 minus the index and the side is (5 + index) * 6, so index 0 is a
+                    ' 30 px square at alpha 16 and index 14 is 114 px at alpha 2.
+                    c = New SolidBrush(Color.FromArgb(pntPointCurent.Length - (i * 1), intColorRCurent(i), intColorGCurent(i), intColorBCurent(i)))
+                Else
+                    c = New SolidBrush(Color.FromArgb(pntPointCurent.Length - (i * 1), 50, 120, 200))
+                End If
+
+                BufGraphic.FillRectangle(c, CType(pntPointCurent(i).X - (i) - ((5 + i) * intLenSize) / 2, Integer), CType(pntPointCurent(i).Y - (i) - ((5 + i) * intLenSize) / 2, Integer), (CType(5 + i, Integer) * CType(3 * intLenSize, Integer)), (CType(5 + i, Integer) * CType(3 * intLenSize, Integer)))
+            Next i
+
+            ' Both points start at (0, 0), so the first tick with the trail on picks a target.
+            If pntPointForward.X = pntPointCurent(0).X And pntPointForward.Y = pntPointCurent(0).Y Then
+                pntLastPointForward.X = pntPointForward.X
+                pntLastPointForward.Y = pntPointForward.Y
+                Randomize()
+                ' Targets fall from 2 to the width plus 1, and from 2 to the height plus 1.
+                pntPointForward.X = CType(Int(PictureBuf.Width / 1 * Rnd + 2), Integer) * 1
+                pntPointForward.Y = CType(Int(PictureBuf.Height / 1 * Rnd + 2), Integer) * 1
+            End If
+            Dim pntCurentPoint As Point
+            pntCurentPoint.X = pntPointCurent(0).X
+            pntCurentPoint.Y = pntPointCurent(0).Y
+
+            Dim intR, intG, intB As Integer
+            ' Each channel falls from 10 to 249.
+            intR = CType(Int(240 * Rnd + 10), Integer)
+            intG = CType(Int(240 * Rnd + 10), Integer)
+            intB = CType(Int(240 * Rnd + 10), Integer)
+
+            ' The step is the whole gap between the last and new targets, so the head lands on the
+            ' target in one tick and a new target is chosen on the next.
+            If pntPointForward.X > pntLastPointForward.X Then
+                pntCurentPoint.X = CType(pntCurentPoint.X + (CType(pntPointForward.X - pntLastPointForward.X, Integer) / 1), Integer)
+                If pntCurentPoint.X > pntPointForward.X Then
+                    pntCurentPoint.X = pntPointForward.X
+                End If
+            Else
+                pntCurentPoint.X = CType(pntCurentPoint.X - (CType(pntLastPointForward.X - pntPointForward.X, Integer) / 1), Integer)
+                If pntCurentPoint.X < pntPointForward.X Then
+                    pntCurentPoint.X = pntPointForward.X
+                End If
+            End If
+
+            If pntPointForward.Y > pntLastPointForward.Y Then
+                pntCurentPoint.Y = CType(pntCurentPoint.Y + (CType(pntPointForward.Y - pntLastPointForward.Y, Integer) / 1), Integer)
+                If pntCurentPoint.Y > pntPointForward.Y Then
+                    pntCurentPoint.Y = pntPointForward.Y
+                End If
+            Else
+                pntCurentPoint.Y = CType(pntCurentPoint.Y - (CType(pntLastPointForward.Y - pntPointForward.Y, Integer) / 1), Integer)
+                If pntCurentPoint.Y < pntPointForward.Y Then
+                    pntCurentPoint.Y = pntPointForward.Y
+                End If
+            End If
+
+            ' Positions and colours shift together so each square keeps its colour, and the last
+            ' one is dropped.
+            For i = pntPointCurent.Length - 1 To 1 Step -1
+                pntPointCurent(i).X = pntPointCurent(i - 1).X
+                pntPointCurent(i).Y = pntPointCurent(i - 1).Y
+                intColorRCurent(i) = intColorRCurent(i - 1)
+                intColorGCurent(i) = intColorGCurent(i - 1)
+                intColorBCurent(i) = intColorBCurent(i - 1)
+            Next i
+            pntPointCurent(0).X = pntCurentPoint.X
+            pntPointCurent(0).Y = pntCurentPoint.Y
+            intColorRCurent(0) = intR
+            intColorGCurent(0) = intG
+            intColorBCurent(0) = intB
+        End If
+
+        BufGraphic.TextRenderingHint = System.Drawing.Text.TextRenderingHint.AntiAliasGridFit
+        brText = New SolidBrush(Color.MidnightBlue)
+        Dim font As New Font("Microsoft Sans Serif", 14, FontStyle.Bold)
+        BufGraphic.DrawString(strHead, font, brText, 20, 20)
+
+        Dim fontdate As New Font("Microsoft Sans Serif", 9.25)
+        BufGraphic.DrawString(strComment, fontdate, Brushes.Black, New RectangleF(30, 60, PictureBox.Width - 50, PictureBox.Height - 35))
+        PictureBox.Image = PictureBuf
+    End Sub
+
+End Class
