@@ -41,7 +41,7 @@ Public Class FormMain
             ' default folder.
             If Len(TBPath.Text) <= 3 Then TBPath.Text = "C:\PSComplex"
 
-            If Directory.Exists(oldfolder) Then
+            If File.Exists(oldfolder) Then
                 CBKeyDriver.Checked = False
                 ' Checking - this is a first install or update
                 Dim d_lastver, d_newver As String
@@ -88,9 +88,9 @@ Public Class FormMain
             Try
                 Dim regkey As String() = Registry.LocalMachine.OpenSubKey("SOFTWARE").GetSubKeyNames()
                 For i As Integer = 0 To regkey.Length - 1
-                    If regkey(i) = "Rainbow Technologies" Then CBKeyDriver.Checked = False
-                    If regkey(i) = "Safenet Sentinel" Then CBKeyDriver.Checked = False
-                    If regkey(i) = "WIBU-SYSTEMS" Then CBKeyDriver.Checked = False
+                    If StrComp(regkey(i), "Rainbow Technologies", CompareMethod.Text) = 0 Then CBKeyDriver.Checked = False
+                    If StrComp(regkey(i), "Safenet Sentinel", CompareMethod.Text) = 0 Then CBKeyDriver.Checked = False
+                    If StrComp(regkey(i), "WIBU-SYSTEMS", CompareMethod.Text) = 0 Then CBKeyDriver.Checked = False
                 Next
             Catch ex As Exception
 
