@@ -24,6 +24,7 @@ Public Class InstallTests
     End Sub
 
     Public Sub Dispose() Implements IDisposable.Dispose
+        Environment.SetEnvironmentVariable("XDG_DESKTOP_DIR", Nothing)
         For Each form In Application.OpenForms.OfType(Of Form)().ToList()
             form.Dispose()
         Next

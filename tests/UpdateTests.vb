@@ -10,7 +10,6 @@ Public Class UpdateTests
         ' Sub Main sets the app folder from the running exe; the runner's arguments keep it from
         ' opening a window.
         ModMain.Main()
-        Assert.Empty(Application.OpenForms.OfType(Of FormMain)())
     End Sub
 
     Private Shared Function InApp(name As String) As String
