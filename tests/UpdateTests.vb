@@ -78,7 +78,7 @@ Public Class UpdateTests
         WriteManifest(InApp("update.ini"), "<disk>")
         Dim form = OpenForm()
         Dim header = form.UcFormHeader
-        ' Each picture is checked for the head's blue above y = 50 and the comment's black below it.
+        ' Each picture must show the head's blue on row 35 and the comment's black on row 66.
         Dim snapshot = Function() As Byte()
                            Pump(150)
                            Using copy As New Bitmap(header.PictureBox.Image), stream As New MemoryStream()
