@@ -31,30 +31,30 @@ Public Class StartTests
         End Using
     End Function
 
+    ''' <summary>Waits for a window of exactly this title.</summary>
+    Private Shared Function HasWindow(title As String) As Boolean
+        Return WaitFor(Function() Run("xwininfo", "-root -tree").Contains("""" & title & """"))
+    End Function
+
     ''' <summary>Waits for a window of exactly this title, then presses Enter in it.</summary>
     Private Function Answer(title As String) As Boolean
-        If Not WaitFor(Function() Run("xwininfo", "-root -tree").Contains("""" & title & """")) Then Return False
+        If Not HasWindow(title) Then Return False
         Pump(500)
         Run("xdotool", "key Return")
         Return True
     End Function
 
     <Fact>
-    Public Sub MainOpensTheWindowWithNoArgumentOrCdAndEndsOnAnyOther()
+    Public Sub MainOpensTheWindowWithNoArgumentAndEndsOnAnyOtherButCd()
         Start("/other")
         Assert.True(child.WaitForExit(20000))
 
         File.WriteAllText(app & "/update.ini", "<disk>" & vbCrLf)
         Start("")
-        Assert.True(WaitFor(Function() Run("xwininfo", "-root -tree").Contains("""Обновление ПС:Комплекс""")))
-        child.Kill()
-        child.WaitForExit()
-
-        ' With /cd the local manifest is removed first and disk 1 asked for.
-        Start("/cd")
-        Assert.True(WaitFor(Function() Run("xwininfo", "-root -tree").Contains("""Обновление""")))
-        Assert.False(File.Exists(app & "/update.ini"))
+        Assert.True(HasWindow("Обновление ПС:Комплекс"))
     End Sub
+
+    ' The window with /cd is opened and used in the test below.
 
     <Fact>
     Public Sub CdTakesTheManifestFromDiskOneAndUpdatesWithIt()
