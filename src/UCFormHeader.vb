@@ -103,6 +103,7 @@ Public Class UCFormHeader
                 End If
 
                 BufGraphic.FillRectangle(c, CType(pntPointCurent(i).X - (i) - ((5 + i) * intLenSize) / 2, Integer), CType(pntPointCurent(i).Y - (i) - ((5 + i) * intLenSize) / 2, Integer), (CType(5 + i, Integer) * CType(3 * intLenSize, Integer)), (CType(5 + i, Integer) * CType(3 * intLenSize, Integer)))
+                c.Dispose()
             Next i
 
             ' Both points start at (0, 0), so the first tick with the trail on picks a target.
@@ -173,7 +174,14 @@ Public Class UCFormHeader
 
         Dim fontdate As New Font("Microsoft Sans Serif", 9.25)
         BufGraphic.DrawString(strComment, fontdate, Brushes.Black, New RectangleF(30, 60, PictureBox.Width - 50, PictureBox.Height - 35))
+        brText.Dispose()
+        font.Dispose()
+        fontdate.Dispose()
+        BufGraphic.Dispose()
+        ' The picture shown until now is disposed once the new one has taken its place.
+        Dim OldImage As Image = PictureBox.Image
         PictureBox.Image = PictureBuf
+        If OldImage IsNot Nothing Then OldImage.Dispose()
     End Sub
 
 End Class

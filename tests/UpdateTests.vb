@@ -90,6 +90,10 @@ Public Class UpdateTests
                            End Using
                        End Function
         Assert.NotEqual(snapshot(), snapshot())
+        ' The picture that a tick replaces is disposed, so its size can no longer be read.
+        Dim shown = header.PictureBox.Image
+        Pump(150)
+        Assert.Throws(Of ArgumentException)(Function() shown.Width)
         header.MoveOff()
         snapshot()
         Assert.Equal(snapshot(), snapshot())
