@@ -25,7 +25,7 @@ Module ModMain
         'указать рабочую папку
         oShortCut.WorkingDirectory = oShell.ExpandEnvironmentStrings(MakeFolder(strFileName))
         'указать состояния окна исполняемой программы нормальное
-        oShortCut.WindowStyle = 4
+        oShortCut.WindowStyle = 1
 
         'сохронить ярлык
         oShortCut.Save()

@@ -112,7 +112,7 @@ Public Class InstallTests
             Assert.Equal(If(IntPtr.Size = 8, "WibuKeyDriver64.exe", "WibuKeyDriver32.exe"), Ran(strAppPath & "/keydrivers"))
             Assert.Equal("a", File.ReadAllText(target & "/PSComplex/data/a.txt"))
             Assert.Equal({"[Shortcut]", "TargetPath=" & target & "\PSComplex\PSComplex.exe",
-                          "WorkingDirectory=" & target & "\PSComplex", "WindowStyle=4"},
+                          "WorkingDirectory=" & target & "\PSComplex", "WindowStyle=1"},
                          File.ReadAllLines(desktop & "/ПС-Комплекс.lnk"))
             Assert.StartsWith("Установка программы ПС:Комплекс успешно завершена.", boxes.Said.Single())
         End Using
