@@ -10,7 +10,6 @@ Module ModMain
         'получить  путь к напке рабочего стола
         Dim oShell = CreateObject("WScript.Shell") 'сделат объект - объекта
 
-        oShell = CreateObject("WScript.Shell")
         Dim strDesktopFolder = oShell.SpecialFolders("Desktop")
         'если файл есть на раб. столе, то удалить
 
@@ -36,12 +35,12 @@ Module ModMain
     ''' is an empty string. For "a;b;c;", 2 and ";" it gives "b".
     ''' </summary>
     Public Function GetStrFromMas(ByVal FullString As String, ByVal NumOfColumn As Integer, ByVal strSeporater As String) As String
-        Dim slen, slen1, CountRazdel As Long
+        Dim slen, SepBeforeField, CountRazdel As Long
         Dim StartIndex As Integer
         Dim strResult As String
         CountRazdel = 0
         slen = Len(strSeporater) 'Длина разделителя
-        slen1 = 0
+        SepBeforeField = 0
         StartIndex = 0
         strSeporater = Left(strSeporater, slen)
         If NumOfColumn = 1 Then
@@ -56,11 +55,11 @@ Module ModMain
                 CountRazdel = CountRazdel + 1
 
                 ' Remembers where the wanted field begins, at separator number NumOfColumn - 1.
-                If CountRazdel = NumOfColumn - 1 And slen1 = 0 Then
-                    slen1 = StartIndex
+                If CountRazdel = NumOfColumn - 1 And SepBeforeField = 0 Then
+                    SepBeforeField = StartIndex
                 End If
                 If CountRazdel = NumOfColumn Then
-                    strResult = Mid(FullString, slen1 + slen, StartIndex - (slen1 + slen))
+                    strResult = Mid(FullString, SepBeforeField + slen, StartIndex - (SepBeforeField + slen))
                 End If
             Loop
 
@@ -73,13 +72,13 @@ Module ModMain
     ''' </summary>
     Public Function OpenFullTextFile(ByVal strPuthFile As String) As String
         Dim strText As String = ""
-        Dim FileSystemObject, Fl, ts2
+        Dim oFileSystem, oFile, oStream
         On Error Resume Next
-        FileSystemObject = CreateObject("Scripting.FileSystemObject")
-        Fl = FileSystemObject.GetFile(strPuthFile)
-        ts2 = Fl.OpenAsTextStream(1, 0)
-        strText = ts2.ReadAll
-        ts2.Close()
+        oFileSystem = CreateObject("Scripting.FileSystemObject")
+        oFile = oFileSystem.GetFile(strPuthFile)
+        oStream = oFile.OpenAsTextStream(1, 0)
+        strText = oStream.ReadAll
+        oStream.Close()
         OpenFullTextFile = strText
     End Function
     Public Sub Test(ByVal strFile As String)
@@ -111,16 +110,14 @@ Module ModMain
     ''' tried.
     ''' </summary>
     Public Function MakeOurCDDriver(ByVal intDiskNum As Integer) As String
-        Dim Fileread As String
-        Dim strPkn As String
+        Dim strDrive As String
         ' The drive list is read once, so each Retry checks the same drives again.
         Dim Drives As String() = System.IO.Directory.GetLogicalDrives()
         Do
-            For Each Fileread In Drives
+            For Each strDrive In Drives
                 Try
-                    If File.Exists(Fileread & "VALRIVIADisk" & CStr(intDiskNum) & ".ini") Then
-                        strPkn = Fileread
-                        Return strPkn
+                    If File.Exists(strDrive & "VALRIVIADisk" & CStr(intDiskNum) & ".ini") Then
+                        Return strDrive
                     End If
                 Catch ex As Exception
                 End Try
@@ -136,8 +133,7 @@ Module ModMain
         ' The main window opens with no argument or with /cd; any other argument ends without a
         ' window.
         If Len(VB.Command) = 0 Then
-            Dim x = New FormMain
-            Application.Run(x)
+            Application.Run(New FormMain)
         End If
         If VB.Command = "/cd" Then
             Application.Run(New FormMain)
@@ -172,25 +168,25 @@ Module ModMain
         ' The year is the last four characters of the short date.
         gg = VB.Mid(VB.FormatDateTime(dateSet, DateFormat.ShortDate), Len(VB.FormatDateTime(dateSet, DateFormat.ShortDate)) - 3, 4)
         If VB.Mid(VB.FormatDateTime(dateSet, DateFormat.ShortDate), 3, 1) = "." Then
-            mm = VB.Mid(VB.FormatDateTime(dateSet, DateFormat.ShortDate), 1, 2)
+            dd = VB.Mid(VB.FormatDateTime(dateSet, DateFormat.ShortDate), 1, 2)
             If VB.Mid(VB.FormatDateTime(dateSet, DateFormat.ShortDate), 5, 1) = "." Then
-                dd = "0" & VB.Mid(VB.FormatDateTime(dateSet, DateFormat.ShortDate), 4, 1)
+                mm = "0" & VB.Mid(VB.FormatDateTime(dateSet, DateFormat.ShortDate), 4, 1)
             End If
             If VB.Mid(VB.FormatDateTime(dateSet, DateFormat.ShortDate), 6, 1) = "." Then
-                dd = VB.Mid(VB.FormatDateTime(dateSet, DateFormat.ShortDate), 4, 2)
+                mm = VB.Mid(VB.FormatDateTime(dateSet, DateFormat.ShortDate), 4, 2)
             End If
         End If
         If Mid(VB.FormatDateTime(dateSet, DateFormat.ShortDate), 2, 1) = "." Then
-            mm = "0" & VB.Mid(VB.FormatDateTime(dateSet, DateFormat.ShortDate), 1, 1)
+            dd = "0" & VB.Mid(VB.FormatDateTime(dateSet, DateFormat.ShortDate), 1, 1)
             If VB.Mid(VB.FormatDateTime(dateSet, DateFormat.ShortDate), 4, 1) = "." Then
-                dd = "0" & VB.Mid(VB.FormatDateTime(dateSet, DateFormat.ShortDate), 3, 1)
+                mm = "0" & VB.Mid(VB.FormatDateTime(dateSet, DateFormat.ShortDate), 3, 1)
             End If
             If VB.Mid(VB.FormatDateTime(dateSet, DateFormat.ShortDate), 5, 1) = "." Then
-                dd = VB.Mid(VB.FormatDateTime(dateSet, DateFormat.ShortDate), 3, 2)
+                mm = VB.Mid(VB.FormatDateTime(dateSet, DateFormat.ShortDate), 3, 2)
             End If
         End If
         Dim tt As Date
-        tt = (VB.FormatDateTime(dateSet, DateFormat.ShortTime))
+        tt = VB.FormatDateTime(dateSet, DateFormat.ShortTime)
         ' Only times with a colon after one or two hour digits are parsed; otherwise hh and mi
         ' stay empty.
         If VB.Mid(VB.FormatDateTime(tt, DateFormat.ShortTime), 3, 1) = ":" Then
@@ -211,7 +207,7 @@ Module ModMain
                 mi = VB.Mid(VB.FormatDateTime(tt, DateFormat.ShortTime), 3, 2)
             End If
         End If
-        MakeDateInText = gg + dd + mm + hh + mi
+        MakeDateInText = gg + mm + dd + hh + mi
     End Function
     ''' <summary>
     ''' Cuts off the last backslash and everything after it: C:\a\b.txt gives C:\a. With no
