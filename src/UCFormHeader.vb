@@ -1,8 +1,6 @@
 Option Explicit On
 
 Imports System
-Imports System.Single
-Imports System.Math
 Imports System.Drawing.Drawing2D
 
 Public Class UCFormHeader
@@ -11,7 +9,7 @@ Public Class UCFormHeader
     Private pntPointCurent(15) As Point
     Private intColorRCurent(15), intColorGCurent(15), intColorBCurent(15) As Integer
     Private strHead, strComment As String
-    Private blIsMovie As Boolean = False
+    Private blIsMoving As Boolean = False
 
     Public Property Head() As String
         Get
@@ -35,15 +33,15 @@ Public Class UCFormHeader
     ''' This only sets the flag; the running timer picks it up on its next tick.
     ''' </summary>
     Public Sub MoveOn()
-        blIsMovie = True
+        blIsMoving = True
     End Sub
 
     Public Sub MoveOff()
-        blIsMovie = False
+        blIsMoving = False
     End Sub
 
     Private Sub UCFormHeader_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Load
-        blIsMovie = False
+        blIsMoving = False
         TimerMove.Start()
     End Sub
 
@@ -81,29 +79,25 @@ Public Class UCFormHeader
 
         Dim BufGraphic As Graphics = Graphics.FromImage(PictureBuf)
 
-        Dim Image1 As Image
-        Image1 = PictureBuf
-
-        Dim c As Object
+        Dim brSquare As SolidBrush
         Dim brText As SolidBrush
 
         Dim intLenSize As Integer
         intLenSize = 2 ' diametr
-        If blIsMovie = True Then
-            Dim intDx, intDy As Integer
+        If blIsMoving = True Then
             ' Oldest squares are drawn first, so newer ones sit on top; index 15 only holds a
             ' position and is never drawn.
             For i = pntPointCurent.Length - 2 To 0 Step -1
                 If ModMain.DefaultInterfaceIsVika Then
                     ' Alpha is 16 minus the index and the side is (5 + index) * 6, so index 0 is a
                     ' 30 px square at alpha 16 and index 14 is 114 px at alpha 2.
-                    c = New SolidBrush(Color.FromArgb(pntPointCurent.Length - (i * 1), intColorRCurent(i), intColorGCurent(i), intColorBCurent(i)))
+                    brSquare = New SolidBrush(Color.FromArgb(pntPointCurent.Length - i, intColorRCurent(i), intColorGCurent(i), intColorBCurent(i)))
                 Else
-                    c = New SolidBrush(Color.FromArgb(pntPointCurent.Length - (i * 1), 50, 120, 200))
+                    brSquare = New SolidBrush(Color.FromArgb(pntPointCurent.Length - i, 50, 120, 200))
                 End If
 
-                BufGraphic.FillRectangle(c, CType(pntPointCurent(i).X - (i) - ((5 + i) * intLenSize) / 2, Integer), CType(pntPointCurent(i).Y - (i) - ((5 + i) * intLenSize) / 2, Integer), (CType(5 + i, Integer) * CType(3 * intLenSize, Integer)), (CType(5 + i, Integer) * CType(3 * intLenSize, Integer)))
-                c.Dispose()
+                BufGraphic.FillRectangle(brSquare, CType(pntPointCurent(i).X - i - ((5 + i) * intLenSize) / 2, Integer), CType(pntPointCurent(i).Y - i - ((5 + i) * intLenSize) / 2, Integer), (5 + i) * 3 * intLenSize, (5 + i) * 3 * intLenSize)
+                brSquare.Dispose()
             Next i
 
             ' Both points start at (0, 0), so the first tick with the trail on picks a target.
@@ -112,8 +106,8 @@ Public Class UCFormHeader
                 pntLastPointForward.Y = pntPointForward.Y
                 Randomize()
                 ' Targets fall from 2 to the width plus 1, and from 2 to the height plus 1.
-                pntPointForward.X = CType(Int(PictureBuf.Width / 1 * Rnd + 2), Integer) * 1
-                pntPointForward.Y = CType(Int(PictureBuf.Height / 1 * Rnd + 2), Integer) * 1
+                pntPointForward.X = CType(Int(PictureBuf.Width / 1 * Rnd + 2), Integer)
+                pntPointForward.Y = CType(Int(PictureBuf.Height / 1 * Rnd + 2), Integer)
             End If
             Dim pntCurentPoint As Point
             pntCurentPoint.X = pntPointCurent(0).X
@@ -128,24 +122,24 @@ Public Class UCFormHeader
             ' The step is the whole gap between the last and new targets, so the head lands on the
             ' target in one tick and a new target is chosen on the next.
             If pntPointForward.X > pntLastPointForward.X Then
-                pntCurentPoint.X = CType(pntCurentPoint.X + (CType(pntPointForward.X - pntLastPointForward.X, Integer) / 1), Integer)
+                pntCurentPoint.X = pntCurentPoint.X + (pntPointForward.X - pntLastPointForward.X)
                 If pntCurentPoint.X > pntPointForward.X Then
                     pntCurentPoint.X = pntPointForward.X
                 End If
             Else
-                pntCurentPoint.X = CType(pntCurentPoint.X - (CType(pntLastPointForward.X - pntPointForward.X, Integer) / 1), Integer)
+                pntCurentPoint.X = pntCurentPoint.X - (pntLastPointForward.X - pntPointForward.X)
                 If pntCurentPoint.X < pntPointForward.X Then
                     pntCurentPoint.X = pntPointForward.X
                 End If
             End If
 
             If pntPointForward.Y > pntLastPointForward.Y Then
-                pntCurentPoint.Y = CType(pntCurentPoint.Y + (CType(pntPointForward.Y - pntLastPointForward.Y, Integer) / 1), Integer)
+                pntCurentPoint.Y = pntCurentPoint.Y + (pntPointForward.Y - pntLastPointForward.Y)
                 If pntCurentPoint.Y > pntPointForward.Y Then
                     pntCurentPoint.Y = pntPointForward.Y
                 End If
             Else
-                pntCurentPoint.Y = CType(pntCurentPoint.Y - (CType(pntLastPointForward.Y - pntPointForward.Y, Integer) / 1), Integer)
+                pntCurentPoint.Y = pntCurentPoint.Y - (pntLastPointForward.Y - pntPointForward.Y)
                 If pntCurentPoint.Y < pntPointForward.Y Then
                     pntCurentPoint.Y = pntPointForward.Y
                 End If
