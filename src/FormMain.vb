@@ -153,7 +153,7 @@ Public Class FormMain
     Private Sub BNExt_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles BNExt.Click
 
 
-        Dim instr As String
+        Dim strActions As String
         Dim blInstall As Boolean = False
 
         If Panel1.Visible Then
@@ -171,10 +171,8 @@ Public Class FormMain
             ' Each installer is awaited in turn, so the runtime and driver are in place before the
             ' files are copied.
             If CBFramework4.Checked Then
-                Dim procinfo As Process
-                procinfo = Process.Start(strAppPath & "\dotnetfx\dotnetfx.exe")
-                procinfo.WaitForExit()
-                instr = instr & CBFramework4.Text & vbNewLine
+                Process.Start(strAppPath & "\dotnetfx\dotnetfx.exe").WaitForExit()
+                strActions = strActions & CBFramework4.Text & vbNewLine
             End If
 
             If CBKeyDriver.Checked Then
@@ -182,30 +180,22 @@ Public Class FormMain
                     ' An IntPtr.Size of 8 means a 64-bit process, which selects the 64-bit driver
                     ' package.
                     If (IntPtr.Size = 8) Then
-                        Dim procinfo2 As Process
-                        procinfo2 = Process.Start(strAppPath & "\keydrivers\WibuKeyDriver64.exe")
-                        procinfo2.WaitForExit()
+                        Process.Start(strAppPath & "\keydrivers\WibuKeyDriver64.exe").WaitForExit()
                     Else
-                        Dim procinfo2 As Process
-                        procinfo2 = Process.Start(strAppPath & "\keydrivers\WibuKeyDriver32.exe")
-                        procinfo2.WaitForExit()
+                        Process.Start(strAppPath & "\keydrivers\WibuKeyDriver32.exe").WaitForExit()
                     End If
 
                 End If
 
                 If RBSafenet.Checked Then
-                    Dim procinfo2 As Process
-                    procinfo2 = Process.Start(strAppPath & "\keydrivers\SentinelKeyDriver.exe")
-                    procinfo2.WaitForExit()
+                    Process.Start(strAppPath & "\keydrivers\SentinelKeyDriver.exe").WaitForExit()
                 End If
 
                 If RBGuardant.Checked Then
-                    Dim procinfo As Process
-                    procinfo = Process.Start(strAppPath & "\keydrivers\GrdDrivers.exe")
-                    procinfo.WaitForExit()
+                    Process.Start(strAppPath & "\keydrivers\GrdDrivers.exe").WaitForExit()
                 End If
 
-                instr = instr & CBKeyDriver.Text & vbNewLine
+                strActions = strActions & CBKeyDriver.Text & vbNewLine
             End If
 
             ' With no program copy selected, the manifest loop is skipped and the run goes
@@ -220,10 +210,10 @@ Public Class FormMain
         Me.Refresh()
 
 
-        Dim i, j, c1 As Integer
+        Dim i, j, intFileCount As Integer
         Dim strText As String = ModMain.OpenFullTextFile(strAppPath & strSystemFolder & "\update.ini")
-        Dim str1, str2 As String
-        Dim cdstatus As Integer
+        Dim strDisk, strFile As String
+        Dim intDiskCount As Integer
         Dim cddriver As String
         Dim copysrcfile As String
         Dim copydistfile As String
@@ -237,14 +227,14 @@ Public Class FormMain
         For i = 1 To Len(strText)
 
             If Mid$(strText, i, Len("<disk>")) = "<disk>" Then
-                cdstatus = cdstatus + 1
+                intDiskCount = intDiskCount + 1
 
             End If
 
         Next i
 
-        For i = 1 To cdstatus
-            str1 = GetStrFromMas(strText, i, "<disk>")
+        For i = 1 To intDiskCount
+            strDisk = GetStrFromMas(strText, i, "<disk>")
             cddriver = MakeOurCDDriver(i)
 
             ' An empty disk path stops the whole run. Disks copied earlier are not rolled back.
@@ -259,19 +249,19 @@ Public Class FormMain
                 Exit Sub
             End If
 
-            c1 = 0
-            For j = 1 To Len(str1)
-                If Mid$(str1, j, Len("<file>")) = "<file>" Then
-                    c1 = c1 + 1
+            intFileCount = 0
+            For j = 1 To Len(strDisk)
+                If Mid$(strDisk, j, Len("<file>")) = "<file>" Then
+                    intFileCount = intFileCount + 1
                 End If
             Next j
 
             ProgressBar.Value = 0
             ProgressBar.Minimum = 0
-            ProgressBar.Maximum = c1
+            ProgressBar.Maximum = intFileCount
             ProgressBar.Visible = True
 
-            For j = 1 To c1
+            For j = 1 To intFileCount
 
                 ' The copy runs on the UI thread. Without DoEvents, a Cancel click would not be
                 ' handled until the whole loop ended.
@@ -286,11 +276,11 @@ Public Class FormMain
                     Exit Sub
                 End If
 
-                str2 = GetStrFromMas(str1, j, "<file>")
+                strFile = GetStrFromMas(strDisk, j, "<file>")
                 ' The first "<p>" field is appended to the disk path, and the second to the
                 ' install folder.
-                copysrcfile = cddriver & GetStrFromMas(str2, 1, "<p>")
-                copydistfile = TBPath.Text & "\" & GetStrFromMas(str2, 2, "<p>")
+                copysrcfile = cddriver & GetStrFromMas(strFile, 1, "<p>")
+                copydistfile = TBPath.Text & "\" & GetStrFromMas(strFile, 2, "<p>")
 
                 LFileSrc.Text = "Из " & copysrcfile
                 LFileDist.Text = "в " & copydistfile
@@ -320,7 +310,7 @@ Public Class FormMain
         Next i
 
         ' This entry is added only after every disk has been copied.
-        instr = instr & CBPSComplex.Text & vbNewLine
+        strActions = strActions & CBPSComplex.Text & vbNewLine
 
 ENDLINE:
 
@@ -333,7 +323,7 @@ ENDLINE:
             ' An existing PSComplex_scale.ini marks a previous install. The user is then offered a
             ' launch instead of a new desktop shortcut.
             If File.Exists(TBPath.Text & "\PSComplex_scale.ini") Then
-                MsgBox("Выполнены следующие действия:" & vbNewLine & vbNewLine & instr, MsgBoxStyle.Information, "Установка")
+                MsgBox("Выполнены следующие действия:" & vbNewLine & vbNewLine & strActions, MsgBoxStyle.Information, "Установка")
                 If MsgBox("Вы желаете сейчас запустить программу ПС:Комплекс?", MsgBoxStyle.Information Or MsgBoxStyle.YesNo, Me.Text) = MsgBoxResult.Yes Then
                     Process.Start(TBPath.Text & "\PSComplex.exe")
                 End If
